@@ -19,7 +19,7 @@ Public Class Form1
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim ImgList As New ImageList()
-        ImgList.ImageSize = New Size(24, 32)
+        ImgList.ImageSize = New System.Drawing.Size(24, 32)
         ListView1.SmallImageList = ImgList
         ListView1.SmallImageList.Images.Add(My.Resources.file_word_regular)     ' 0
         ListView1.SmallImageList.Images.Add(My.Resources.file_excel_regular)    ' 1
@@ -174,7 +174,7 @@ Public Class Form1
                                 Try
                                     ' Aspect 1 is DVASPECT_CONTENT and lindex -1 means the whole
                                     ' content. The drawing goes into the memory DC that holds bmp.
-                                    ivo.Draw(1, -1, 0, Nothing, 0, hdcinmemory, Nothing, Nothing, Nothing)
+                                    ivo.Draw(1, -1, 0, Nothing, 0, hdcinmemory, Nothing, Nothing, Nothing, Nothing)
                                     bmpfromhdc = Image.FromHbitmap(bmp)
                                     Exit For
                                 Catch ex As Exception
