@@ -1,0 +1,9 @@
+#!/bin/sh
+# Builds Multi PDF Merger and starts it under Mono, with Ghostscript from stubs/ProgramFiles
+# unless ProgramFiles is already set (see README).
+here=$(cd "$(dirname "$0")" && pwd)
+dotnet build "$here/src/App.vbproj" -nologo -v q -clp:ErrorsOnly || exit 1
+# Mono's registry has no Internet Explorer key for Form1_Load to open.
+mkdir -p "$HOME/.mono/registry/CurrentUser/software/microsoft/internet explorer/main/featurecontrol/feature_browser_emulation"
+export ProgramFiles="${ProgramFiles-$here/stubs/ProgramFiles}" MONO_IOMAP=all
+exec mono "$here/src/bin/Debug/net48/MultiPDFMerger.exe" "$@"
