@@ -30,10 +30,13 @@ Friend Module FormDriver
     End Sub
 
     Friend Sub Finish()
+        Waiting.ToList().ForEach(Sub(poll) poll.Dispose())
         CloseMainForm()
         Folders.ForEach(Sub(folder) Directory.Delete(folder, True))
         Folders.Clear()
     End Sub
+
+    Private ReadOnly Waiting As New List(Of Windows.Forms.Timer)
 
     ''' <summary>
     ''' Answers the next modal window from inside its own message loop. Disposing the returned
@@ -41,6 +44,8 @@ Friend Module FormDriver
     ''' </summary>
     Friend Function Answer(reply As Action(Of Form)) As IDisposable
         Dim poll As New Windows.Forms.Timer With {.Interval = 100}
+        Waiting.Add(poll)
+        AddHandler poll.Disposed, Sub() Waiting.Remove(poll)
         AddHandler poll.Tick,
             Sub()
                 Dim dialog As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
