@@ -3,7 +3,5 @@
 # unless ProgramFiles is already set (see README).
 here=$(cd "$(dirname "$0")" && pwd)
 dotnet build "$here/src/App.vbproj" -nologo -v q -clp:ErrorsOnly || exit 1
-# Mono's registry has no Internet Explorer key for Form1_Load to open.
-mkdir -p "$HOME/.mono/registry/CurrentUser/software/microsoft/internet explorer/main/featurecontrol/feature_browser_emulation"
 export ProgramFiles="${ProgramFiles-$here/stubs/ProgramFiles}" MONO_IOMAP=all
 exec mono "$here/src/bin/Debug/net48/MultiPDFMerger.exe" "$@"

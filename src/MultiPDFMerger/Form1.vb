@@ -31,8 +31,9 @@ Public Class Form1
         ListView1.SmallImageList.Images.Add(My.Resources.file_image_regular)    ' 7
         ListView1.SmallImageList.Images.Add(My.Resources.edge_brands)           ' 8
         ' This per-executable value makes the embedded WebBrowser render in IE11 mode instead of
-        ' the legacy default. FormClosing removes it again.
-        My.Computer.Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION", True).SetValue(Path.GetFileName(Application.ExecutablePath), 11001, Microsoft.Win32.RegistryValueKind.DWord)
+        ' the legacy default. The key is created when it is missing. FormClosing removes the value
+        ' again.
+        My.Computer.Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION").SetValue(Path.GetFileName(Application.ExecutablePath), 11001, Microsoft.Win32.RegistryValueKind.DWord)
     End Sub
 
     ''' <summary>
@@ -149,7 +150,7 @@ Public Class Form1
                         WebBrowser1.Height = BrHeight
                         WebBrowser1.Width = BrWidth
                         WebBrowser1.Navigate(New Uri("about:blank"))
-                        WebBrowser1.Document.Write(String.Empty)
+                        WebBrowser1.Document?.Write(String.Empty)
                         WebBrowser1.Navigate(New Uri(lvi.Text))
                         WaitForIE(WebBrowser1)
                         If WebBrowser1.Document.Body IsNot Nothing Then
@@ -186,6 +187,7 @@ Public Class Form1
                             ' Image.FromHbitmap has built a managed Bitmap from bmp.
                             g.ReleaseHdc(hdc)
                             g.Dispose()
+                            pb.Dispose()
                             NativeMethods.DeleteDC(hdcinmemory)
                             NativeMethods.DeleteObject(bmp)
 
@@ -206,7 +208,7 @@ Public Class Form1
                                 ' Backslashes must be escaped before the parentheses, otherwise
                                 ' the escapes added for "(" and ")" would be doubled. -dNOSAFER
                                 ' lets viewjpeg.ps open a file named at run time.
-                                Dim shellString As String = $"{GsExe} -dNOPAUSE -dNOSAFER -sDEVICE=pdfwrite -sOUTPUTFILE={TmpDoc} -dBATCH ""{GsPath}\Lib\viewjpeg.ps"" -c (""{TmpJPG.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")}"") viewJPEG"
+                                Dim shellString As String = $"{GsExe} -dNOPAUSE -dNOSAFER -sDEVICE=pdfwrite -sOUTPUTFILE=""{TmpDoc}"" -dBATCH ""{GsPath}\Lib\viewjpeg.ps"" -c (""{TmpJPG.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")}"") viewJPEG"
                                 Shell(shellString, AppWinStyle.Hide, True)
                             Else
                                 ' Counts how many A4-proportioned (210 x 297) pages fit into the
@@ -224,6 +226,7 @@ Public Class Form1
                                     Dim cutPiece As Bitmap = New Bitmap(section.Width, section.Height)
                                     Dim cutsection As Graphics = Graphics.FromImage(cutPiece)
                                     cutsection.DrawImage(bmpfromhdc, New Rectangle(0, 0, section.Width, section.Height), section, GraphicsUnit.Pixel)
+                                    cutsection.Dispose()
                                     TmpDoc = $"{FileIO.SpecialDirectories.Temp}\{Guid.NewGuid.ToString()}.pdf"
                                     TmpDel.Add(TmpDoc)
                                     TmpPDF.Add(TmpDoc)
@@ -231,7 +234,7 @@ Public Class Form1
                                     TmpDel.Add(TmpJPG)
                                     cutPiece.Save(TmpJPG, ImageFormat.Jpeg)
                                     cutPiece.Dispose()
-                                    Dim shellString As String = $"{GsExe} -dNOPAUSE -dNOSAFER -sDEVICE=pdfwrite -sOUTPUTFILE={TmpDoc} -dBATCH ""{GsPath}\Lib\viewjpeg.ps"" -c (""{TmpJPG.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")}"") viewJPEG"
+                                    Dim shellString As String = $"{GsExe} -dNOPAUSE -dNOSAFER -sDEVICE=pdfwrite -sOUTPUTFILE=""{TmpDoc}"" -dBATCH ""{GsPath}\Lib\viewjpeg.ps"" -c (""{TmpJPG.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")}"") viewJPEG"
                                     Shell(shellString, AppWinStyle.Hide, True)
                                 Next
                             End If
@@ -254,11 +257,12 @@ Public Class Form1
                                         DocWordOpen.PageSetup.Orientation = Microsoft.Office.Interop.Word.WdOrientation.wdOrientLandscape
                                     End If
                                     TmpDoc = $"{FileIO.SpecialDirectories.Temp}\{Guid.NewGuid.ToString()}.pdf"
-                                    ' The temp path is listed before export, so it is also queued
-                                    ' for deletion if the export throws.
+                                    ' The temp path is queued for deletion before export, so it is
+                                    ' also deleted if the export throws. It joins the merge only
+                                    ' after the export has succeeded.
                                     TmpDel.Add(TmpDoc)
-                                    TmpPDF.Add(TmpDoc)
                                     DocWordOpen.SaveAs2(TmpDoc, FileFormat:=Word.WdSaveFormat.wdFormatPDF)
+                                    TmpPDF.Add(TmpDoc)
                                     DocWordOpen.Close(False)
                                     AppWordOpen.Quit()
                                 Catch ex As Exception
@@ -273,8 +277,8 @@ Public Class Form1
                                     End If
                                     TmpDoc = $"{FileIO.SpecialDirectories.Temp}\{Guid.NewGuid.ToString()}.pdf"
                                     TmpDel.Add(TmpDoc)
-                                    TmpPDF.Add(TmpDoc)
                                     DocExcelOpen.ExportAsFixedFormat(Type:=Excel.XlFixedFormatType.xlTypePDF, Filename:=TmpDoc)
+                                    TmpPDF.Add(TmpDoc)
                                     DocExcelOpen.Close(False)
                                     AppExcelOpen.Quit()
                                 Catch ex As Exception
@@ -291,8 +295,8 @@ Public Class Form1
                                     End If
                                     TmpDoc = $"{FileIO.SpecialDirectories.Temp}\{Guid.NewGuid.ToString()}.pdf"
                                     TmpDel.Add(TmpDoc)
-                                    TmpPDF.Add(TmpDoc)
                                     DocPowerPointOpen.SaveAs(TmpDoc, PowerPoint.PpSaveAsFileType.ppSaveAsPDF)
+                                    TmpPDF.Add(TmpDoc)
                                     DocPowerPointOpen.Close()
                                     AppPowerPointOpen.Quit()
                                 Catch ex As Exception
@@ -304,8 +308,8 @@ Public Class Form1
                                     DocPubOpen = AppPubOpen.Open(lvi.Text)
                                     TmpDoc = $"{FileIO.SpecialDirectories.Temp}\{Guid.NewGuid.ToString()}.pdf"
                                     TmpDel.Add(TmpDoc)
-                                    TmpPDF.Add(TmpDoc)
                                     DocPubOpen.ExportAsFixedFormat(Publisher.PbFixedFormatType.pbFixedFormatTypePDF, TmpDoc)
+                                    TmpPDF.Add(TmpDoc)
                                     DocPubOpen.Close()
                                     AppPubOpen.Quit()
                                 Catch ex As Exception
@@ -317,8 +321,8 @@ Public Class Form1
                                     DocVisioOpen = AppVisioOpen.Documents.Open(lvi.Text)
                                     TmpDoc = $"{FileIO.SpecialDirectories.Temp}\{Guid.NewGuid.ToString()}.pdf"
                                     TmpDel.Add(TmpDoc)
-                                    TmpPDF.Add(TmpDoc)
                                     DocVisioOpen.ExportAsFixedFormat(Visio.VisFixedFormatTypes.visFixedFormatPDF, TmpDoc, Visio.VisDocExIntent.visDocExIntentPrint, Visio.VisPrintOutRange.visPrintAll)
+                                    TmpPDF.Add(TmpDoc)
                                     DocVisioOpen.Close()
                                     AppVisioOpen.Quit()
                                 Catch ex As Exception
@@ -328,31 +332,33 @@ Public Class Form1
                                 TmpDoc = $"{FileIO.SpecialDirectories.Temp}\{Guid.NewGuid.ToString()}.pdf"
                                 TmpDel.Add(TmpDoc)
                                 TmpPDF.Add(TmpDoc)
-                                Dim shellString As String = $"{GsExe} -dNOPAUSE -dNOSAFER -sDEVICE=pdfwrite -sOUTPUTFILE={TmpDoc} -dBATCH ""{GsPath}\Lib\viewjpeg.ps"" -c (""{lvi.Text.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")}"") viewJPEG"
+                                Dim shellString As String = $"{GsExe} -dNOPAUSE -dNOSAFER -sDEVICE=pdfwrite -sOUTPUTFILE=""{TmpDoc}"" -dBATCH ""{GsPath}\Lib\viewjpeg.ps"" -c (""{lvi.Text.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")}"") viewJPEG"
                                 Shell(shellString, AppWinStyle.Hide, True)
                             Case ".gif"
                                 TmpDoc = $"{FileIO.SpecialDirectories.Temp}\{Guid.NewGuid.ToString()}.pdf"
                                 TmpDel.Add(TmpDoc)
                                 TmpPDF.Add(TmpDoc)
-                                Dim shellString As String = $"{GsExe} -dNOPAUSE -dNOSAFER -sDEVICE=pdfwrite -sOUTPUTFILE={TmpDoc} -dBATCH ""{GsPath}\Lib\viewgif.ps"" -c (""{lvi.Text.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")}"") viewGIF"
+                                Dim shellString As String = $"{GsExe} -dNOPAUSE -dNOSAFER -sDEVICE=pdfwrite -sOUTPUTFILE=""{TmpDoc}"" -dBATCH ""{GsPath}\Lib\viewgif.ps"" -c (""{lvi.Text.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")}"") viewGIF"
                                 Shell(shellString, AppWinStyle.Hide, True)
                             ' viewjpeg.ps reads only JPEG, so PNG and TIFF files are first
                             ' re-encoded to a temporary JPEG.
                             Case ".png", ".tif"
                                 TmpJPG = $"{FileIO.SpecialDirectories.Temp}\{Guid.NewGuid.ToString()}.jpg"
                                 TmpDoc = $"{FileIO.SpecialDirectories.Temp}\{Guid.NewGuid.ToString()}.pdf"
+                                ' An image that can't be read or re-encoded is reported and left
+                                ' out of the merge.
                                 Try
                                     Dim newImage As Image = Image.FromFile(lvi.Text)
                                     newImage.Save(TmpJPG, ImageFormat.Jpeg)
                                     newImage.Dispose()
+                                    TmpPDF.Add(TmpDoc)
+                                    Dim shellString As String = $"{GsExe} -dNOPAUSE -dNOSAFER -sDEVICE=pdfwrite -sOUTPUTFILE=""{TmpDoc}"" -dBATCH ""{GsPath}\Lib\viewjpeg.ps"" -c (""{TmpJPG.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")}"") viewJPEG"
+                                    Shell(shellString, AppWinStyle.Hide, True)
                                 Catch ex As Exception
                                     MsgBox(ex.Message)
                                 End Try
                                 TmpDel.Add(TmpJPG)
                                 TmpDel.Add(TmpDoc)
-                                TmpPDF.Add(TmpDoc)
-                                Dim shellString As String = $"{GsExe} -dNOPAUSE -dNOSAFER -sDEVICE=pdfwrite -sOUTPUTFILE={TmpDoc} -dBATCH ""{GsPath}\Lib\viewjpeg.ps"" -c (""{TmpJPG.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")}"") viewJPEG"
-                                Shell(shellString, AppWinStyle.Hide, True)
                             ' PDF and PostScript inputs go straight to the merge and are never
                             ' added to TmpDel, so the user's own files are not deleted.
                             Case ".pdf", ".ps", ".eps"
@@ -374,10 +380,10 @@ Public Class Form1
                 Next
                 Shell(shellStringToPDF, AppWinStyle.Hide, True)
                 Try
-                    ' Only files this method created are deleted. Errors from the deletions are
-                    ' swallowed.
+                    ' Only files this method created are deleted. A file that was never created
+                    ' is skipped. Errors from the deletions are swallowed.
                     For Each s As String In TmpDel
-                        My.Computer.FileSystem.DeleteFile(s)
+                        File.Delete(s)
                     Next
                 Catch ex As Exception
                 End Try
@@ -416,9 +422,10 @@ Public Class Form1
             Next
             Application.DoEvents()
             ' Timer returns seconds since midnight. sw keeps the start of the current one-second
-            ' spin.
+            ' spin. The spin lasts while Timer stays within a second of sw, so it also ends when
+            ' Timer wraps to zero at midnight.
             sw = Microsoft.VisualBasic.DateAndTime.Timer
-            While Microsoft.VisualBasic.DateAndTime.Timer < sw + 1.0F
+            While Microsoft.VisualBasic.DateAndTime.Timer < sw + 1.0F AndAlso Microsoft.VisualBasic.DateAndTime.Timer > sw - 1.0F
                 Application.DoEvents()
             End While
         Next

@@ -14,7 +14,6 @@ Friend Module FormDriver
     ''' unless another ProgramFiles is given.
     ''' </summary>
     Friend Function MainForm(Optional programFiles As String = Nothing) As MultiPDFMerger.Form1
-        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION").Close()
         Environment.SetEnvironmentVariable("ProgramFiles", If(programFiles, Path.Combine(Stubs, "ProgramFiles")))
         Dim form As MultiPDFMerger.Form1 = Global.My.MyProject.Forms.MultiPDFMerger_Form1
         form.Show()

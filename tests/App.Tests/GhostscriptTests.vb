@@ -11,12 +11,14 @@ Public Class GhostscriptTests
 
     <Fact>
     Public Sub TheStartFindsGhostscriptUnderProgramFilesPreferringThe64BitConsoleProgram()
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("SOFTWARE\Microsoft\Internet Explorer", False)
         Dim programFiles As String = NewFolder()
         Dim bin As String = Path.Combine(programFiles, "gs", "9.50", "bin")
         Directory.CreateDirectory(bin)
         File.WriteAllText(Path.Combine(bin, "gswin32c.exe"), "")
         File.WriteAllText(Path.Combine(bin, "gswin64c.exe"), "")
         Dim form As MultiPDFMerger.Form1 = MainForm(programFiles)
+        Assert.Equal(11001, Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION", Path.GetFileName(Application.ExecutablePath), Nothing))
         Assert.Equal(Path.Combine(bin, "gswin64c.exe"), form.GsExe.Replace("\", "/").Replace("//", "/"))
         CloseMainForm()
         File.Delete(Path.Combine(bin, "gswin64c.exe"))

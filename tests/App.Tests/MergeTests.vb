@@ -75,8 +75,12 @@ Public Class MergeTests
             End Function).ToArray()
     End Function
 
+    ''' <summary>
+    ''' App.runsettings gives the tests a temporary folder with spaces in its name.
+    ''' </summary>
     <Fact>
     Public Sub MergeJoinsPdfImagesAndEpsIntoOnePdfInListOrder()
+        Assert.Contains(" ", FileIO.SpecialDirectories.Temp)
         File.WriteAllText(Path.Combine(folder, "text.eps"), $"%!PS-Adobe-3.0 EPSF-3.0{vbLf}%%BoundingBox: 0 0 300 100{vbLf}/Helvetica findfont 30 scalefont setfont 10 50 moveto (EPS) show showpage{vbLf}")
         Dim messages As Integer = Merge(Pdf("two.pdf", "one", "two"),
                                         Picture("red.jpg", Color.Red, ImageFormat.Jpeg),
@@ -88,6 +92,16 @@ Public Class MergeTests
         Assert.Equal({"black", "black", "red", "lime", "blue", "yellow", "black"}, Colors(Path.Combine(folder, "merged.pdf")))
         Assert.Equal(0, form.ProgressBar1.Value)
         Assert.True(form.Button1.Enabled AndAlso form.ListView1.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub AnImageThatCannotBeReadIsReportedAndLeftOutAndNoTemporaryFileStays()
+        Dim broken As String = Path.Combine(folder, "broken.png")
+        File.WriteAllText(broken, "not a picture")
+        Dim before As String() = Directory.GetFiles(Path.GetTempPath())
+        Assert.Equal(1, Merge(broken, Picture("red.jpg", Color.Red, ImageFormat.Jpeg)))
+        Assert.Equal({"red"}, Colors(Path.Combine(folder, "merged.pdf")))
+        Assert.Equal(before, Directory.GetFiles(Path.GetTempPath()))
     End Sub
 
     <Fact>
@@ -107,10 +121,12 @@ Public Class MergeTests
     End Sub
 
     <Fact>
-    Public Sub AnOfficeDocumentIsConvertedAndAMissingOneIsReportedWhileTheRestMerge()
+    Public Sub AnOfficeDocumentIsConvertedAndAMissingOrBrokenOneIsReportedWhileTheRestMerge()
         Dim rtf As String = Path.Combine(folder, "letter.rtf")
         File.WriteAllText(rtf, "{\rtf1\ansi Dear reader\par}")
-        Assert.Equal(1, Merge(Path.Combine(folder, "gone.docx"), rtf, Pdf("last.pdf", "last")))
+        Dim broken As String = Path.Combine(folder, "broken.docx")
+        File.WriteAllText(broken, "PK" & ChrW(3) & ChrW(4) & "not a document")
+        Assert.Equal(2, Merge(Path.Combine(folder, "gone.docx"), rtf, broken, Pdf("last.pdf", "last")))
         Dim text As String = Gs($"-sDEVICE=txtwrite -o - ""{Path.Combine(folder, "merged.pdf")}""")
         Assert.Matches("(?s)Dear reader.*last", text)
     End Sub
