@@ -147,7 +147,7 @@ Partial Class Form1
         Me.SaveFileDialog1.AutoUpgradeEnabled = False
         Me.SaveFileDialog1.DefaultExt = "pdf"
         Me.SaveFileDialog1.FileName = "*.pdf"
-        Me.SaveFileDialog1.Filter = "PDF (*.pdf)|PDF"
+        Me.SaveFileDialog1.Filter = "PDF (*.pdf)|*.pdf"
         '
         'ProgressBar1
         '

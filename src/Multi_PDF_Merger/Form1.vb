@@ -39,9 +39,9 @@ Public Class Form1
         ListView1.SmallImageList.Images.Add(My.Resources.file_csv_solid)
         ListView1.SmallImageList.Images.Add(My.Resources.file_image_regular)
         ListView1.SmallImageList.Images.Add(My.Resources.edge_brands)
-        'Set WebBrowser version
+        'Set WebBrowser version, creating the key when it is missing
         My.Computer.Registry.CurrentUser _
-            .OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION", True) _
+            .CreateSubKey("SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION") _
             .SetValue(Path.GetFileName(System.Windows.Forms.Application.ExecutablePath),
             11001,
             RegistryValueKind.DWord)
@@ -147,7 +147,7 @@ Public Class Form1
                             WebBrowser1.Height = brHeight
                             WebBrowser1.Width = brWidth
                             WebBrowser1.Navigate("about:blank")
-                            WebBrowser1.Document.Write(String.Empty)
+                            WebBrowser1.Document?.Write(String.Empty)
                             WebBrowser1.Navigate(oneItem.Text)
                             WaitForIE(WebBrowser1)
                             If WebBrowser1.Document.Body IsNot Nothing Then
@@ -185,6 +185,7 @@ Public Class Form1
                                 End If
                                 g.ReleaseHdc(memDc)
                                 g.Dispose()
+                                tpPicture.Dispose()
                                 NativeMethods.DeleteDC(hDc)
                                 NativeMethods.DeleteObject(hBmp)
                                 ' Below this height-to-width ratio the whole capture becomes one
@@ -225,9 +226,11 @@ Public Class Form1
                                         ' high, ending at row 3601.
                                         Dim mRect = New Rectangle(0, CInt(Math.Floor(i * IP2.Height / PartCount)), IP2.Width, CInt(Math.Ceiling(IP2.Height / PartCount)))
                                         Dim tmpImage = New Bitmap(mRect.Width, mRect.Height)
-                                        Graphics.FromImage(tmpImage).DrawImage(IP2,
-                                            New Rectangle(0, 0, mRect.Width, mRect.Height), mRect,
-                                            GraphicsUnit.Pixel)
+                                        Using slice As Graphics = Graphics.FromImage(tmpImage)
+                                            slice.DrawImage(IP2,
+                                                New Rectangle(0, 0, mRect.Width, mRect.Height), mRect,
+                                                GraphicsUnit.Pixel)
+                                        End Using
                                         TempFile = String.Format("{0}\{1}.pdf", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
                                         PDFFiles.Add(TempFile)
                                         PDFFilesN.Add(TempFile)
@@ -254,13 +257,14 @@ Public Class Form1
                                             myWinWord = New Word.Application()
                                             WDisOK = True
                                         End If
-                                        ' If Open throws, nothing is added to the lists, and after
-                                        ' the message the item is left out of the merge.
+                                        ' If Open throws, nothing is added to the lists. A part joins
+                                        ' PDFFilesN only after its export, so after the message a
+                                        ' failed item is left out of the merge.
                                         Dim wDoc As Word.Document = myWinWord.Documents.Open(oneItem.Text)
                                         TempFile = String.Format("{0}\{1}.pdf", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
                                         PDFFiles.Add(TempFile)
-                                        PDFFilesN.Add(TempFile)
                                         wDoc.SaveAs2(TempFile, Word.WdSaveFormat.wdFormatPDF)
+                                        PDFFilesN.Add(TempFile)
                                         wDoc.Close()
                                     Catch ex As Exception
                                         MsgBox(ex.Message)
@@ -274,8 +278,8 @@ Public Class Form1
                                         Dim myBook As Excel.Workbook = myWinExcel.Workbooks.Open(oneItem.Text)
                                         TempFile = String.Format("{0}\{1}.pdf", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
                                         PDFFiles.Add(TempFile)
-                                        PDFFilesN.Add(TempFile)
                                         myBook.ExportAsFixedFormat(Excel.XlFixedFormatType.xlTypePDF, TempFile)
+                                        PDFFilesN.Add(TempFile)
                                         myBook.Close()
                                     Catch ex As Exception
                                         MsgBox(ex.Message)
@@ -289,8 +293,8 @@ Public Class Form1
                                         Dim myPresentation As PowerPoint.Presentation = myPowerPoint.Presentations.Open(oneItem.Text, MsoTriState.msoFalse, MsoTriState.msoFalse, MsoTriState.msoTrue)
                                         TempFile = String.Format("{0}\{1}.pdf", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
                                         PDFFiles.Add(TempFile)
-                                        PDFFilesN.Add(TempFile)
                                         myPresentation.SaveAs(TempFile, PowerPoint.PpSaveAsFileType.ppSaveAsPDF, MsoTriState.msoTriStateMixed)
+                                        PDFFilesN.Add(TempFile)
                                         myPresentation.Close()
                                     Catch ex As Exception
                                         MsgBox(ex.Message)
@@ -304,8 +308,8 @@ Public Class Form1
                                         Dim myPublication As Publisher.Document = myPublisher.Open(oneItem.Text, False, True, Publisher.PbSaveOptions.pbPromptToSaveChanges)
                                         TempFile = String.Format("{0}\{1}.pdf", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
                                         PDFFiles.Add(TempFile)
-                                        PDFFilesN.Add(TempFile)
                                         myPublication.ExportAsFixedFormat(Publisher.PbFixedFormatType.pbFixedFormatTypePDF, TempFile, Publisher.PbFixedFormatIntent.pbIntentPrinting, True, -1, -1, -1, -1, -1, -1, -1, True, Publisher.PbPrintStyle.pbPrintStyleDefault, True, True)
+                                        PDFFilesN.Add(TempFile)
                                         myPublication.Close()
                                     Catch ex As Exception
                                         MsgBox(ex.Message)
@@ -319,8 +323,8 @@ Public Class Form1
                                         Dim myDiagram As Visio.Document = myVisio.Documents.Open(oneItem.Text)
                                         TempFile = String.Format("{0}\{1}.pdf", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
                                         PDFFiles.Add(TempFile)
-                                        PDFFilesN.Add(TempFile)
                                         myDiagram.ExportAsFixedFormat(Visio.VisFixedFormatTypes.visFixedFormatPDF, TempFile, Visio.VisDocExIntent.visDocExIntentPrint, Visio.VisPrintOutRange.visPrintAll, 1, -1, False, True, True, True, False)
+                                        PDFFilesN.Add(TempFile)
                                         myDiagram.Close()
                                     Catch ex As Exception
                                         MsgBox(ex.Message)
@@ -350,22 +354,24 @@ Public Class Form1
                                     ' are re-encoded as JPEG first.
                                     Dim TempFile0 = String.Format("{0}\{1}.jpg", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
                                     Dim TempFile1 = String.Format("{0}\{1}.pdf", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
+                                    ' An image that can't be read or re-encoded is reported and
+                                    ' left out of the merge.
                                     Try
                                         Dim m As Image = Image.FromFile(oneItem.Text)
                                         m.Save(TempFile0, ImageFormat.Jpeg)
                                         m.Dispose()
+                                        PDFFilesN.Add(TempFile1)
+                                        Shell(String.Format("""{0}"" -dNOPAUSE -sDEVICE=pdfwrite -sOUTPUTFILE=""{1}"" -dBATCH ""{2}\Lib\viewjpeg.ps"" -c (""{3}"") viewJPEG",
+                                            gsExe,
+                                            TempFile1,
+                                            gsPath,
+                                            TempFile0.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")),
+                                            0, True)
                                     Catch ex As Exception
                                         MsgBox(ex.Message)
                                     End Try
                                     PDFFiles.Add(TempFile0)
                                     PDFFiles.Add(TempFile1)
-                                    PDFFilesN.Add(TempFile1)
-                                    Shell(String.Format("""{0}"" -dNOPAUSE -sDEVICE=pdfwrite -sOUTPUTFILE=""{1}"" -dBATCH ""{2}\Lib\viewjpeg.ps"" -c (""{3}"") viewJPEG",
-                                        gsExe,
-                                        TempFile1,
-                                        gsPath,
-                                        TempFile0.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")),
-                                        0, True)
                                 Case ".pdf", ".ps", ".eps"
                                     ' The user's own files go only into PDFFilesN, so the cleanup
                                     ' loop never deletes them.
@@ -392,10 +398,10 @@ Public Class Form1
                     Next
                     Shell(Boom, 0, True)
                     Try
-                        ' The whole loop shares one Try, so the first file that cannot be deleted
-                        ' ends the cleanup for the rest.
+                        ' A file that was never created is skipped. The whole loop shares one Try,
+                        ' so the first file that cannot be deleted ends the cleanup for the rest.
                         For Each tFile As String In PDFFiles
-                            My.Computer.FileSystem.DeleteFile(tFile)
+                            File.Delete(tFile)
                         Next
                     Catch ex As Exception
 
@@ -416,8 +422,8 @@ Public Class Form1
     End Sub
     Private Sub WaitForIE(ByRef wb As WebBrowser)
         ' Each call runs 5 rounds. A round waits while the browser is busy, then up to 500 x 10 ms
-        ' for Complete, then pumps messages for one second. So every call takes at least 5
-        ' seconds.
+        ' for Complete, then pumps messages for one second, or until Timer wraps at midnight. So
+        ' every call takes about 5 seconds.
         Static dblWait As Single
         For k = 1 To 5
             Do While wb.IsBusy
@@ -430,7 +436,7 @@ Public Class Form1
             Next
             System.Windows.Forms.Application.DoEvents()
             dblWait = DateAndTime.Timer
-            While DateAndTime.Timer < dblWait + 1
+            While DateAndTime.Timer < dblWait + 1 AndAlso DateAndTime.Timer > dblWait - 1
                 System.Windows.Forms.Application.DoEvents()
             End While
         Next
@@ -506,9 +512,9 @@ Public Class Form1
         Next
     End Sub
     Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
-        ' This is skipped when the first selected item is already at the top. Items move front to
-        ' back, so each takes the place just above it.
-        If ListView1.SelectedItems(0).Index <> 0 Then
+        ' This is skipped when nothing is selected or the first selected item is already at the
+        ' top. Items move front to back, so each takes the place just above it.
+        If ListView1.SelectedItems.Count > 0 AndAlso ListView1.SelectedItems(0).Index <> 0 Then
             For i As Integer = 0 To ListView1.SelectedItems.Count - 1
                 Dim index As Integer = ListView1.SelectedItems(i).Index
                 Dim lvi As ListViewItem = ListView1.SelectedItems(i)
@@ -518,9 +524,10 @@ Public Class Form1
         End If
     End Sub
     Private Sub ToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem2.Click
-        ' This is skipped when the last selected item is already at the bottom. Items move back to
-        ' front, so a moved item never lands on one still waiting to move.
-        If ListView1.SelectedItems(ListView1.SelectedItems.Count - 1).Index + 1 <> ListView1.Items.Count Then
+        ' This is skipped when nothing is selected or the last selected item is already at the
+        ' bottom. Items move back to front, so a moved item never lands on one still waiting to
+        ' move.
+        If ListView1.SelectedItems.Count > 0 AndAlso ListView1.SelectedItems(ListView1.SelectedItems.Count - 1).Index + 1 <> ListView1.Items.Count Then
             For i As Integer = ListView1.SelectedItems.Count - 1 To 0 Step -1
                 Dim index As Integer = ListView1.SelectedItems(i).Index
                 Dim lvi As ListViewItem = ListView1.SelectedItems(i)
