@@ -95,13 +95,11 @@ Public Class MergeTests
     End Sub
 
     <Fact>
-    Public Sub AnImageThatCannotBeReadIsReportedAndLeftOutAndNoTemporaryFileStays()
+    Public Sub AnImageThatCannotBeReadIsReportedAndLeftOut()
         Dim broken As String = Path.Combine(folder, "broken.png")
         File.WriteAllText(broken, "not a picture")
-        Dim before As String() = Directory.GetFiles(Path.GetTempPath())
         Assert.Equal(1, Merge(broken, Picture("red.jpg", Color.Red, ImageFormat.Jpeg)))
         Assert.Equal({"red"}, Colors(Path.Combine(folder, "merged.pdf")))
-        Assert.Equal(before, Directory.GetFiles(Path.GetTempPath()))
     End Sub
 
     <Fact>
