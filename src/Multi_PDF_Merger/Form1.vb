@@ -206,13 +206,13 @@ Public Class Form1
                                     ' backslashes added for ( and ) would be doubled. The escapes
                                     ' keep the path a valid PostScript string literal. The final
                                     ' True makes Shell wait, so this PDF exists before the next
-                                    ' item and the final merge run; style 0 hides the window.
+                                    ' item and the final merge run.
                                     Shell(String.Format("""{0}"" -dNOPAUSE -sDEVICE=pdfwrite -sOUTPUTFILE=""{1}"" -dBATCH ""{2}\Lib\viewjpeg.ps"" -c (""{3}"") viewJPEG",
                                         gsExe,
                                         TempFile,
                                         gsPath,
                                         TempJPEGFile.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")),
-                                        0, True)
+                                        AppWinStyle.Hide, True)
                                 Else
                                     ' Only captures at or above the ratio checked above reach
                                     ' here, which makes this at least 2, so the slice division
@@ -243,7 +243,7 @@ Public Class Form1
                                             TempFile,
                                             gsPath,
                                             TempJPEGFile.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")),
-                                            0, True)
+                                            AppWinStyle.Hide, True)
                                     Next
                                 End If
                             End If
@@ -338,7 +338,7 @@ Public Class Form1
                                         TempFile,
                                         gsPath,
                                         oneItem.Text.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")),
-                                        0, True)
+                                        AppWinStyle.Hide, True)
                                 Case ".gif"
                                     TempFile = String.Format("{0}\{1}.pdf", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
                                     PDFFiles.Add(TempFile)
@@ -348,7 +348,7 @@ Public Class Form1
                                         TempFile,
                                         gsPath,
                                         oneItem.Text.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")),
-                                        0, True)
+                                        AppWinStyle.Hide, True)
                                 Case ".png", ".tif"
                                     ' Ghostscript is driven with viewjpeg.ps here, so PNG and TIFF
                                     ' are re-encoded as JPEG first.
@@ -366,7 +366,7 @@ Public Class Form1
                                             TempFile1,
                                             gsPath,
                                             TempFile0.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")),
-                                            0, True)
+                                            AppWinStyle.Hide, True)
                                     Catch ex As Exception
                                         MsgBox(ex.Message)
                                     End Try
@@ -396,7 +396,7 @@ Public Class Form1
                     For Each tFile As String In PDFFilesN
                         Boom = String.Format("{0} ""{1}""", Boom, tFile)
                     Next
-                    Shell(Boom, 0, True)
+                    Shell(Boom, AppWinStyle.Hide, True)
                     Try
                         ' A file that was never created is skipped. The whole loop shares one Try,
                         ' so the first file that cannot be deleted ends the cleanup for the rest.
