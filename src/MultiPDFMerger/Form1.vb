@@ -173,9 +173,9 @@ Public Class Form1
                             ' the 1 x 1 placeholder.
                             For idx As Integer = 1 To 100
                                 Try
-                                    ' Aspect 1 is DVASPECT_CONTENT and lindex -1 means the whole
-                                    ' content. The drawing goes into the memory DC that holds bmp.
-                                    ivo.Draw(1, -1, 0, Nothing, 0, hdcinmemory, Nothing, Nothing, Nothing, Nothing)
+                                    ' lindex -1 means the whole content. The drawing goes into the
+                                    ' memory DC that holds bmp.
+                                    ivo.Draw(DVASPECT.DVASPECT_CONTENT, -1, 0, Nothing, 0, hdcinmemory, Nothing, Nothing, Nothing, Nothing)
                                     bmpfromhdc = Image.FromHbitmap(bmp)
                                     Exit For
                                 Catch ex As Exception

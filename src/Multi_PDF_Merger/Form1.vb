@@ -172,7 +172,7 @@ Public Class Form1
                                 ' used instead.
                                 For j As Integer = 1 To 100
                                     Try
-                                        objView.Draw(1, -1, Nothing, Nothing, Nothing, CUInt(CInt(hDc)), Nothing, Nothing, Nothing, Nothing)
+                                        objView.Draw(Microsoft.VisualStudio.OLE.Interop.DVASPECT.DVASPECT_CONTENT, -1, Nothing, Nothing, Nothing, hDc, Nothing, Nothing, Nothing, Nothing)
                                         IP2 = Image.FromHbitmap(hBmp)
                                         Exit For
                                     Catch ex As Exception
