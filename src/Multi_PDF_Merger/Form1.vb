@@ -47,30 +47,30 @@ Public Class Form1
             RegistryValueKind.DWord)
     End Sub
     Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
-        Dim sPath As String = Environment.GetEnvironmentVariable("ProgramFiles(x86)")
-        Dim ssPath As String = Environment.GetEnvironmentVariable("ProgramFiles")
-        Dim myList As List(Of String) = New List(Of String)()
+        Dim programFilesX86 As String = Environment.GetEnvironmentVariable("ProgramFiles(x86)")
+        Dim programFiles As String = Environment.GetEnvironmentVariable("ProgramFiles")
+        Dim gsFolders As List(Of String) = New List(Of String)()
         Dim myGhostScript As String
         ' ProgramFiles is searched before ProgramFiles(x86). A missing gs folder throws and is
         ' skipped.
-        If ssPath IsNot String.Empty Then
+        If programFiles IsNot String.Empty Then
             Try
                 ' Subfolders are tried in the reverse of the order GetDirectories returns them.
-                myList.AddRange(Directory.GetDirectories(String.Format("{0}\gs\", ssPath)).Reverse())
+                gsFolders.AddRange(Directory.GetDirectories(String.Format("{0}\gs\", programFiles)).Reverse())
             Catch ex As Exception
 
             End Try
         End If
-        If sPath IsNot String.Empty Then
+        If programFilesX86 IsNot String.Empty Then
             Try
-                myList.AddRange(Directory.GetDirectories(String.Format("{0}\gs\", sPath)).Reverse())
+                gsFolders.AddRange(Directory.GetDirectories(String.Format("{0}\gs\", programFilesX86)).Reverse())
             Catch ex As Exception
 
             End Try
         End If
         ' The first folder holding a console executable wins. Within a folder, the 64-bit
         ' executable is preferred over the 32-bit one.
-        For Each sDir As String In myList
+        For Each sDir As String In gsFolders
             myGhostScript = String.Format("{0}\bin\gswin64c.exe", sDir)
             If File.Exists(myGhostScript) Then
                 gsPath = sDir
@@ -120,7 +120,7 @@ Public Class Form1
             Dim pdfFile As String = SaveFileDialog1.FileName
             If pdfFile IsNot String.Empty Then
                 If mResult = DialogResult.OK Then
-                    Dim Boom As String
+                    Dim mergeCommand As String
                     ' These stay disabled for the whole run because WaitForIE pumps messages with
                     ' DoEvents. Otherwise a click could start a second merge or change the list
                     ' mid-run.
@@ -162,36 +162,36 @@ Public Class Form1
                                 tpPicture.Width = WebBrowser1.Width
                                 tpPicture.Height = WebBrowser1.Height
                                 Dim g As Graphics = tpPicture.CreateGraphics()
-                                Dim memDc As IntPtr = g.GetHdc()
-                                Dim hDc As IntPtr = NativeMethods.CreateCompatibleDC(IntPtr.Zero)
-                                Dim hBmp As IntPtr = NativeMethods.CreateCompatibleBitmap(memDc, WebBrowser1.Width, WebBrowser1.Height)
-                                NativeMethods.SelectObject(hDc, hBmp)
-                                Dim IP2 As Bitmap = Nothing
+                                Dim pictureDc As IntPtr = g.GetHdc()
+                                Dim memDc As IntPtr = NativeMethods.CreateCompatibleDC(IntPtr.Zero)
+                                Dim hBmp As IntPtr = NativeMethods.CreateCompatibleBitmap(pictureDc, WebBrowser1.Width, WebBrowser1.Height)
+                                NativeMethods.SelectObject(memDc, hBmp)
+                                Dim pageImage As Bitmap = Nothing
                                 ' Draw is tried up to 100 times and any exception is ignored. If
-                                ' every try fails, IP2 stays Nothing and DrawToBitmap below is
-                                ' used instead.
+                                ' every try fails, pageImage stays Nothing and DrawToBitmap below
+                                ' is used instead.
                                 For j As Integer = 1 To 100
                                     Try
-                                        objView.Draw(Microsoft.VisualStudio.OLE.Interop.DVASPECT.DVASPECT_CONTENT, -1, Nothing, Nothing, Nothing, hDc, Nothing, Nothing, Nothing, Nothing)
-                                        IP2 = Image.FromHbitmap(hBmp)
+                                        objView.Draw(Microsoft.VisualStudio.OLE.Interop.DVASPECT.DVASPECT_CONTENT, -1, Nothing, Nothing, Nothing, memDc, Nothing, Nothing, Nothing, Nothing)
+                                        pageImage = Image.FromHbitmap(hBmp)
                                         Exit For
                                     Catch ex As Exception
 
                                     End Try
                                 Next
-                                If IP2 Is Nothing Then
-                                    IP2 = New Bitmap(WebBrowser1.Width, WebBrowser1.Height)
-                                    WebBrowser1.DrawToBitmap(IP2, New Rectangle(0, 0, WebBrowser1.Width, WebBrowser1.Height))
+                                If pageImage Is Nothing Then
+                                    pageImage = New Bitmap(WebBrowser1.Width, WebBrowser1.Height)
+                                    WebBrowser1.DrawToBitmap(pageImage, New Rectangle(0, 0, WebBrowser1.Width, WebBrowser1.Height))
                                 End If
-                                g.ReleaseHdc(memDc)
+                                g.ReleaseHdc(pictureDc)
                                 g.Dispose()
                                 tpPicture.Dispose()
-                                NativeMethods.DeleteDC(hDc)
+                                NativeMethods.DeleteDC(memDc)
                                 NativeMethods.DeleteObject(hBmp)
                                 ' Below this height-to-width ratio the whole capture becomes one
                                 ' page. At or above it, the capture is cut into horizontal slices
                                 ' and each slice becomes its own page.
-                                If IP2.Height / IP2.Width < 2.8380952380952382 Then
+                                If pageImage.Height / pageImage.Width < 2.8380952380952382 Then
                                     TempFile = String.Format("{0}\{1}.pdf", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
                                     ' PDFFiles lists every temporary file to delete at the end,
                                     ' and PDFFilesN lists the parts to merge, in order. The JPEG
@@ -200,8 +200,8 @@ Public Class Form1
                                     PDFFilesN.Add(TempFile)
                                     TempJPEGFile = String.Format("{0}\{1}.jpg", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
                                     PDFFiles.Add(TempJPEGFile)
-                                    IP2.Save(TempJPEGFile, ImageFormat.Jpeg)
-                                    IP2.Dispose()
+                                    pageImage.Save(TempJPEGFile, ImageFormat.Jpeg)
+                                    pageImage.Dispose()
                                     ' Backslashes must be escaped before the parentheses, or the
                                     ' backslashes added for ( and ) would be doubled. The escapes
                                     ' keep the path a valid PostScript string literal. The final
@@ -218,16 +218,16 @@ Public Class Form1
                                     ' here, which makes this at least 2, so the slice division
                                     ' below never divides by zero. Example: 1200 by 3600 pixels
                                     ' gives 3600 * 210 / 1200 / 297 = 2.12, so 2 parts.
-                                    Dim PartCount As Integer = CInt(Math.Floor(IP2.Height * 210 / IP2.Width / 297))
+                                    Dim PartCount As Integer = CInt(Math.Floor(pageImage.Height * 210 / pageImage.Width / 297))
                                     For i = 0 To PartCount - 1
                                         ' Slice tops are rounded down and heights rounded up so
                                         ' that together the slices cover every row. Example:
                                         ' height 3601 in 2 parts gives tops 0 and 1800, each 1801
                                         ' high, ending at row 3601.
-                                        Dim mRect = New Rectangle(0, CInt(Math.Floor(i * IP2.Height / PartCount)), IP2.Width, CInt(Math.Ceiling(IP2.Height / PartCount)))
+                                        Dim mRect = New Rectangle(0, CInt(Math.Floor(i * pageImage.Height / PartCount)), pageImage.Width, CInt(Math.Ceiling(pageImage.Height / PartCount)))
                                         Dim tmpImage = New Bitmap(mRect.Width, mRect.Height)
                                         Using slice As Graphics = Graphics.FromImage(tmpImage)
-                                            slice.DrawImage(IP2,
+                                            slice.DrawImage(pageImage,
                                                 New Rectangle(0, 0, mRect.Width, mRect.Height), mRect,
                                                 GraphicsUnit.Pixel)
                                         End Using
@@ -352,26 +352,26 @@ Public Class Form1
                                 Case ".png", ".tif"
                                     ' Ghostscript is driven with viewjpeg.ps here, so PNG and TIFF
                                     ' are re-encoded as JPEG first.
-                                    Dim TempFile0 = String.Format("{0}\{1}.jpg", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
-                                    Dim TempFile1 = String.Format("{0}\{1}.pdf", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
+                                    Dim ConvertedJPEGFile = String.Format("{0}\{1}.jpg", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
+                                    Dim ConvertedPDFFile = String.Format("{0}\{1}.pdf", FileIO.SpecialDirectories.Temp, Guid.NewGuid().ToString())
                                     ' An image that can't be read or re-encoded is reported and
                                     ' left out of the merge.
                                     Try
-                                        Dim m As Image = Image.FromFile(oneItem.Text)
-                                        m.Save(TempFile0, ImageFormat.Jpeg)
-                                        m.Dispose()
-                                        PDFFilesN.Add(TempFile1)
+                                        Dim sourceImage As Image = Image.FromFile(oneItem.Text)
+                                        sourceImage.Save(ConvertedJPEGFile, ImageFormat.Jpeg)
+                                        sourceImage.Dispose()
+                                        PDFFilesN.Add(ConvertedPDFFile)
                                         Shell(String.Format("""{0}"" -dNOPAUSE -sDEVICE=pdfwrite -sOUTPUTFILE=""{1}"" -dBATCH ""{2}\Lib\viewjpeg.ps"" -c (""{3}"") viewJPEG",
                                             gsExe,
-                                            TempFile1,
+                                            ConvertedPDFFile,
                                             gsPath,
-                                            TempFile0.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")),
+                                            ConvertedJPEGFile.Replace("\", "\\").Replace(")", "\)").Replace("(", "\(")),
                                             AppWinStyle.Hide, True)
                                     Catch ex As Exception
                                         MsgBox(ex.Message)
                                     End Try
-                                    PDFFiles.Add(TempFile0)
-                                    PDFFiles.Add(TempFile1)
+                                    PDFFiles.Add(ConvertedJPEGFile)
+                                    PDFFiles.Add(ConvertedPDFFile)
                                 Case ".pdf", ".ps", ".eps"
                                     ' The user's own files go only into PDFFilesN, so the cleanup
                                     ' loop never deletes them.
@@ -390,13 +390,13 @@ Public Class Form1
                     ' Parts are appended in PDFFilesN order, which follows the ListView order, so
                     ' the list order becomes the page order of the result. Each path is quoted so
                     ' spaces survive.
-                    Boom = String.Format("""{0}"" -dNOPAUSE -sDEVICE=pdfwrite -sOUTPUTFILE=""{1}"" -dBATCH",
+                    mergeCommand = String.Format("""{0}"" -dNOPAUSE -sDEVICE=pdfwrite -sOUTPUTFILE=""{1}"" -dBATCH",
                         gsExe,
                         pdfFile)
                     For Each tFile As String In PDFFilesN
-                        Boom = String.Format("{0} ""{1}""", Boom, tFile)
+                        mergeCommand = String.Format("{0} ""{1}""", mergeCommand, tFile)
                     Next
-                    Shell(Boom, AppWinStyle.Hide, True)
+                    Shell(mergeCommand, AppWinStyle.Hide, True)
                     Try
                         ' A file that was never created is skipped. The whole loop shares one Try,
                         ' so the first file that cannot be deleted ends the cleanup for the rest.
@@ -424,7 +424,7 @@ Public Class Form1
         ' Each call runs 5 rounds. A round waits while the browser is busy, then up to 500 x 10 ms
         ' for Complete, then pumps messages for one second, or until Timer wraps at midnight. So
         ' every call takes about 5 seconds.
-        Static dblWait As Single
+        Static spinStart As Single
         For k = 1 To 5
             Do While wb.IsBusy
                 System.Windows.Forms.Application.DoEvents()
@@ -435,8 +435,8 @@ Public Class Form1
                 Thread.Sleep(10)
             Next
             System.Windows.Forms.Application.DoEvents()
-            dblWait = DateAndTime.Timer
-            While DateAndTime.Timer < dblWait + 1 AndAlso DateAndTime.Timer > dblWait - 1
+            spinStart = DateAndTime.Timer
+            While DateAndTime.Timer < spinStart + 1 AndAlso DateAndTime.Timer > spinStart - 1
                 System.Windows.Forms.Application.DoEvents()
             End While
         Next
