@@ -111,9 +111,9 @@ Public Class Form1
         ' Nothing happens for an empty list or a cancelled save dialog.
         If ListView1.Items.Count > 0 Then
             SaveFileDialog1.FileName = "*.pdf"
-            Dim DRIfile As DialogResult = SaveFileDialog1.ShowDialog
+            Dim saveResult As DialogResult = SaveFileDialog1.ShowDialog
             Dim fn As String = SaveFileDialog1.FileName
-            If fn IsNot String.Empty AndAlso DRIfile = DialogResult.OK Then
+            If fn IsNot String.Empty AndAlso saveResult = DialogResult.OK Then
                 ' Controls stay disabled for the whole merge. WaitForIE pumps messages with
                 ' DoEvents, so the list could otherwise be changed while it is being walked.
                 ListView1.Enabled = False
@@ -407,7 +407,7 @@ Public Class Form1
     ''' seconds, even for a page that is already loaded.
     ''' </summary>
     Private Sub WaitForIE(ByRef wb As WebBrowser)
-        Static sw As Single
+        Static spinStart As Single
         For seconds As Integer = 1 To 5
             While wb.IsBusy
                 Application.DoEvents()
@@ -421,11 +421,11 @@ Public Class Form1
                 End If
             Next
             Application.DoEvents()
-            ' Timer returns seconds since midnight. sw keeps the start of the current one-second
-            ' spin. The spin lasts while Timer stays within a second of sw, so it also ends when
-            ' Timer wraps to zero at midnight.
-            sw = Microsoft.VisualBasic.DateAndTime.Timer
-            While Microsoft.VisualBasic.DateAndTime.Timer < sw + 1.0F AndAlso Microsoft.VisualBasic.DateAndTime.Timer > sw - 1.0F
+            ' Timer returns seconds since midnight. spinStart keeps the start of the current
+            ' one-second spin. The spin lasts while Timer stays within a second of spinStart, so it
+            ' also ends when Timer wraps to zero at midnight.
+            spinStart = Microsoft.VisualBasic.DateAndTime.Timer
+            While Microsoft.VisualBasic.DateAndTime.Timer < spinStart + 1.0F AndAlso Microsoft.VisualBasic.DateAndTime.Timer > spinStart - 1.0F
                 Application.DoEvents()
             End While
         Next
