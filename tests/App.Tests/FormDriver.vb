@@ -11,11 +11,14 @@ Friend Module FormDriver
 
     ''' <summary>
     ''' Opens the main form as the start command does, with Ghostscript from stubs/ProgramFiles
-    ''' unless another ProgramFiles is given.
+    ''' unless another ProgramFiles is given. Its file dialogs start in the temporary folder: where
+    ''' the folder Mono remembers from the last run is gone, Mono's dialog stops on a message.
     ''' </summary>
     Friend Function MainForm(Optional programFiles As String = Nothing) As MultiPDFMerger.Form1
         Environment.SetEnvironmentVariable("ProgramFiles", If(programFiles, Path.Combine(Stubs, "ProgramFiles")))
         Dim form As MultiPDFMerger.Form1 = Global.My.MyProject.Forms.MultiPDFMerger_Form1
+        form.OpenFileDialog1.InitialDirectory = Path.GetTempPath()
+        form.SaveFileDialog1.InitialDirectory = Path.GetTempPath()
         form.Show()
         For i As Integer = 1 To 20
             Application.DoEvents()
